@@ -41,14 +41,14 @@ Partial Friend Class FormSONDAGEM
 				If TXTPROFS.Text = GOLPES(I, 1) Then
 					FLAGINS = False
 					GOLPES(I, 1) = TXTPROFS.Text
-					' "@@" pads to at least two characters, right-aligned, so "5" becomes " 5" and
-					' the list columns stay lined up.
-					GOLPES(I, 2) = Format(TXTGO1S.Text, "@@")
-					GOLPES(I, 3) = Format(TXTCA1S.Text, "@@")
-					GOLPES(I, 4) = Format(TXTGO2S.Text, "@@")
-					GOLPES(I, 5) = Format(TXTCA2S.Text, "@@")
-					GOLPES(I, 6) = Format(TXTGO3S.Text, "@@")
-					GOLPES(I, 7) = Format(TXTCA3S.Text, "@@")
+					' RSet right-aligns in two characters, so "5" becomes " 5" and the list columns
+					' stay lined up.
+					GOLPES(I, 2) = RSet(TXTGO1S.Text, 2)
+					GOLPES(I, 3) = RSet(TXTCA1S.Text, 2)
+					GOLPES(I, 4) = RSet(TXTGO2S.Text, 2)
+					GOLPES(I, 5) = RSet(TXTCA2S.Text, 2)
+					GOLPES(I, 6) = RSet(TXTGO3S.Text, 2)
+					GOLPES(I, 7) = RSet(TXTCA3S.Text, 2)
 					ILB = I - 1
 				End If
 			Next I
@@ -195,7 +195,7 @@ Partial Friend Class FormSONDAGEM
 			TXTGO1S.Text = "  "
 		End If
 		TXTGO1S.Text = StrConv(TXTGO1S.Text, VbStrConv.Uppercase)
-		TXTGO1S.Text = Format(TXTGO1S.Text, "!@@")
+		TXTGO1S.Text = LSet(TXTGO1S.Text, 2)
 		If Not Trim(TXTGO1S.Text) = "" And Trim(TXTCA1S.Text) = "" Then
 			TXTCA1S.Text = "15"
 		End If
@@ -204,7 +204,7 @@ Partial Friend Class FormSONDAGEM
 		If TXTGO2S.Text = "" Then
 			TXTGO2S.Text = "  "
 		End If
-		TXTGO2S.Text = Format(TXTGO2S.Text, "!@@")
+		TXTGO2S.Text = LSet(TXTGO2S.Text, 2)
 		If Not Trim(TXTGO2S.Text) = "" And Trim(TXTCA2S.Text) = "" Then
 			TXTCA2S.Text = "15"
 		End If
@@ -213,7 +213,7 @@ Partial Friend Class FormSONDAGEM
 		If TXTGO3S.Text = "" Then
 			TXTGO3S.Text = "  "
 		End If
-		TXTGO3S.Text = Format(TXTGO3S.Text, "!@@")
+		TXTGO3S.Text = LSet(TXTGO3S.Text, 2)
 		If Not Trim(TXTGO3S.Text) = "" And Trim(TXTCA3S.Text) = "" Then
 			TXTCA3S.Text = "15"
 		End If
@@ -222,19 +222,19 @@ Partial Friend Class FormSONDAGEM
 		If TXTCA1S.Text = "" Then
 			TXTCA1S.Text = "  "
 		End If
-		TXTCA1S.Text = Format(TXTCA1S.Text, "!@@")
+		TXTCA1S.Text = LSet(TXTCA1S.Text, 2)
 	End Sub
 	Private Sub TXTCA2S_Exit(ByVal Cancel As Boolean)
 		If TXTCA2S.Text = "" Then
 			TXTCA2S.Text = "  "
 		End If
-		TXTCA2S.Text = Format(TXTCA2S.Text, "!@@")
+		TXTCA2S.Text = LSet(TXTCA2S.Text, 2)
 	End Sub
 	Private Sub TXTCA3S_Exit(ByVal Cancel As Boolean)
 		If TXTCA3S.Text = "" Then
 			TXTCA3S.Text = "  "
 		End If
-		TXTCA3S.Text = Format(TXTCA3S.Text, "!@@")
+		TXTCA3S.Text = LSet(TXTCA3S.Text, 2)
 	End Sub
 
 	Private Sub TXTPROFS_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TXTPROFS.KeyPress

@@ -53,7 +53,7 @@ Partial Class FormSONDAGEM
             LINHA(20) = LineInput(1)
 
             ' Every header label written on save is 24 characters wide, so values start at column
-            ' 25. Trim drops the padding that Format adds on save.
+            ' 25. Trim drops the padding that LSet and RSet add on save.
             TXTREFE.Text = Trim(Mid(LINHA(1), 25))
             TXTCLIE.Text = Trim(Mid(LINHA(2), 25))
             TXTENDR.Text = Trim(Mid(LINHA(3), 25))
@@ -68,7 +68,7 @@ Partial Class FormSONDAGEM
 
 
             TXTENGE.Text = Trim(Mid(LINHA(9), 25))
-            ' A 10-character level and a 20-character date/time, matching the "!@@@..." masks in
+            ' A 10-character level and a 20-character date/time, matching the LSet widths in
             ' CMDSALVARDADOS_Click.
             TXTNAIN.Text = Trim(Mid(LINHA(10), 25, 10))
             TXTNAINDH.Text = Trim(Mid(LINHA(10), 35, 20))
@@ -78,7 +78,7 @@ Partial Class FormSONDAGEM
             TXTDENU.Text = Trim(Mid(LINHA(12), 25))
             TXTDEST.Text = Trim(Mid(LINHA(13), 25))
 
-            ' Three 5-character fields, matching the "@@@@@" masks on save.
+            ' Three 5-character fields, matching the RSet widths on save.
             TXTELC1.Text = Trim(Mid(LINHA(14), 25, 5))
             TXTELC2.Text = Trim(Mid(LINHA(14), 30, 5))
             TXTELC3.Text = Trim(Mid(LINHA(14), 35, 5))
@@ -215,22 +215,22 @@ Partial Class FormSONDAGEM
             LINHA(8) = LI(8) & TXTCOT1.Text
             LINHA(9) = LI(9) & TXTENGE.Text
 
-            LINHA(10) = LI(10) & Format(TXTNAIN.Text, "!@@@@@@@@@@")
-            LINHA(10) = LINHA(10) & Format(TXTNAINDH.Text, "!@@@@@@@@@@@@@@@@@@@@")
+            LINHA(10) = LI(10) & LSet(TXTNAIN.Text, 10)
+            LINHA(10) = LINHA(10) & LSet(TXTNAINDH.Text, 20)
 
-            LINHA(11) = LI(11) & Format(TXTNAFI.Text, "!@@@@@@@@@@")
-            LINHA(11) = LINHA(11) & Format(TXTNAFIDH.Text, "!@@@@@@@@@@@@@@@@@@@@")
+            LINHA(11) = LI(11) & LSet(TXTNAFI.Text, 10)
+            LINHA(11) = LINHA(11) & LSet(TXTNAFIDH.Text, 20)
 
             LINHA(12) = LI(12) & TXTDENU.Text
             LINHA(13) = LI(13) & TXTDEST.Text
 
-            LINHA(14) = LI(14) & Format(TXTELC1.Text, "@@@@@") & Format(TXTELC2.Text, "@@@@@") & Format(TXTELC3.Text, "@@@@@")
+            LINHA(14) = LI(14) & RSet(TXTELC1.Text, 5) & RSet(TXTELC2.Text, 5) & RSet(TXTELC3.Text, 5)
             LINHA(15) = LI(15) & TXTDATAFS.Text
 
-            LINHA(16) = LI(16) & Format(TXTHOFS1.Text, "@@@@@") & Format(TXTNAFS1.Text, "@@@@@")
-            LINHA(17) = LI(17) & Format(TXTHOFS2.Text, "@@@@@") & Format(TXTNAFS2.Text, "@@@@@")
-            LINHA(18) = LI(18) & Format(TXTHOFS3.Text, "@@@@@") & Format(TXTNAFS3.Text, "@@@@@")
-            LINHA(19) = LI(19) & Format(TXTHOFS4.Text, "@@@@@") & Format(TXTNAFS4.Text, "@@@@@")
+            LINHA(16) = LI(16) & RSet(TXTHOFS1.Text, 5) & RSet(TXTNAFS1.Text, 5)
+            LINHA(17) = LI(17) & RSet(TXTHOFS2.Text, 5) & RSet(TXTNAFS2.Text, 5)
+            LINHA(18) = LI(18) & RSet(TXTHOFS3.Text, 5) & RSet(TXTNAFS3.Text, 5)
+            LINHA(19) = LI(19) & RSet(TXTHOFS4.Text, 5) & RSet(TXTNAFS4.Text, 5)
             LINHA(20) = LI(20) & TXTCOMEN.Text
 
             PrintLine(2, LINHA(1))
@@ -260,22 +260,22 @@ Partial Class FormSONDAGEM
             Dim XVSOMAX As Object, XVSOMAY As Object, XVSOMAZ As Object, XVSOMAW As Object, XVSOMAK As Object, XVSOMAL As Object, XVSOMAM As Object
             For I = 1 To NG
                 XVSOMAX = GOLPES(I, 1) & "   "
-                XVSOMAY = Format(GOLPES(I, 2), "@@") & "/"
+                XVSOMAY = RSet(GOLPES(I, 2), 2) & "/"
                 XVSOMAZ = GOLPES(I, 3) & "   "
-                XVSOMAW = Format(GOLPES(I, 4), "@@") & "/"
+                XVSOMAW = RSet(GOLPES(I, 4), 2) & "/"
                 XVSOMAK = GOLPES(I, 5) & "   "
                 ' A pair is written only when both halves are present. If the middle pair is empty
                 ' and the last is not, the last pair lands in columns 17-21 and is read back into
                 ' the middle slot.
                 If GOLPES(I, 4) <> "" And GOLPES(I, 5) <> "" Then
-                    XVSOMAW = Format(GOLPES(I, 4), "@@") & "/"
+                    XVSOMAW = RSet(GOLPES(I, 4), 2) & "/"
                     XVSOMAK = GOLPES(I, 5) & "   "
                 Else
                     XVSOMAW = ""
                     XVSOMAK = ""
                 End If
                 If GOLPES(I, 6) <> "" And GOLPES(I, 7) <> "" Then
-                    XVSOMAL = Format(GOLPES(I, 6), "@@") & "/"
+                    XVSOMAL = RSet(GOLPES(I, 6), 2) & "/"
                     XVSOMAM = GOLPES(I, 7)
                 Else
                     XVSOMAL = ""
@@ -285,7 +285,7 @@ Partial Class FormSONDAGEM
 
             Next I
 
-            TXT = Format(NM, "@@@@@") & "[CAMADAS]"
+            TXT = RSet(NM, 5) & "[CAMADAS]"
             PrintLine(2, TXT)
             For I = 1 To NM
                 ' With widths 5, 5, 6, 6, 6 and 6 plus these gaps, fields start at columns 1, 9,

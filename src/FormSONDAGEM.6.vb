@@ -63,13 +63,13 @@ Partial Friend Class FormSONDAGEM
         For I = 1 To NM
             TFOR(1) = MATERIAL(I, 1)
             TFOR(2) = MATERIAL(I, 2)
-            ' Mid cuts the value to 8 characters. The "!" fills left to right and the @ marks pad
-            ' with spaces to a fixed width, so "ABC" becomes "ABC     " and the columns line up.
-            TFOR(3) = Format(Mid(MATERIAL(I, 13), 1, 8), "!@@@@@@@@")
-            TFOR(4) = Format(Mid(MATERIAL(I, 14), 1, 8), "!@@@@@@@@")
-            TFOR(5) = Format(Mid(MATERIAL(I, 15), 1, 8), "!@@@@@@@@")
-            TFOR(6) = Format(Mid(MATERIAL(I, 16), 1, 8), "!@@@@@@@@")
-            TFOR(7) = Format(Mid(MATERIAL(I, 7), 1, 20), "!@@@@@@@@@@@@@@@@@@@@")
+            ' Mid cuts the value to 8 characters and LSet pads it with spaces on the right to that
+            ' width, so "ABC" becomes "ABC     " and the columns line up.
+            TFOR(3) = LSet(Mid(MATERIAL(I, 13), 1, 8), 8)
+            TFOR(4) = LSet(Mid(MATERIAL(I, 14), 1, 8), 8)
+            TFOR(5) = LSet(Mid(MATERIAL(I, 15), 1, 8), 8)
+            TFOR(6) = LSet(Mid(MATERIAL(I, 16), 1, 8), 8)
+            TFOR(7) = LSet(Mid(MATERIAL(I, 7), 1, 20), 20)
             Me.LBMATERIAL.Items.Add(TFOR(1) & " " & TFOR(2) & "  " & TFOR(3) & " " & TFOR(4) & " " & TFOR(5) & " " & TFOR(6) & "  " & TFOR(7))
         Next
     End Sub
