@@ -23,7 +23,7 @@ Partial Friend Class FormSONDAGEM
         If TXTNFUR.Text <> "" Then FLAGSALVAR = True
     End Sub
 
-    Private Sub TXTNFUR_Exit(ByVal Cancel As Boolean)
+    Private Sub TXTNFUR_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTNFUR.LostFocus
 
         ' SUBLERREF is called only when TXTENDR is still empty and the hole name is not left as
         ' "SP-01".
@@ -44,7 +44,7 @@ Partial Friend Class FormSONDAGEM
         If TXTCOT1.Text <> "" Then FLAGSALVAR = True
     End Sub
 
-    Private Sub TXTCOT1_Exit(ByVal Cancel As Boolean)
+    Private Sub TXTCOT1_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTCOT1.LostFocus
 
         If TXTCOT1.Text <> "" Then
             ' Val reads only a dot as the decimal point, so a typed "3,5" becomes 3.00. Format
@@ -63,7 +63,7 @@ Partial Friend Class FormSONDAGEM
         If TXTENGE.Text <> "" Then FLAGSALVAR = True
     End Sub
 
-    Private Sub TXTENGE_Exit(ByVal Cancel As Boolean)
+    Private Sub TXTENGE_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTENGE.LostFocus
 
         If TXTENGE.Text <> "" Then
             TXTENGE.Text = Format(Val(TXTENGE.Text), "0.00")
@@ -83,7 +83,7 @@ Partial Friend Class FormSONDAGEM
         If TXTNAIN.Text <> "" Then FLAGSALVAR = True
     End Sub
 
-    Private Sub TXTNAIN_Exit(ByVal Cancel As Boolean)
+    Private Sub TXTNAIN_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTNAIN.LostFocus
 
         If TXTNAIN.Text <> "" Then
             ' The text is upper-cased first so "seco" and "nfe" are kept as words. Any other text
@@ -108,7 +108,7 @@ Partial Friend Class FormSONDAGEM
         If TXTNAFI.Text <> "" Then FLAGSALVAR = True
     End Sub
 
-    Private Sub TXTNAFI_Exit(ByVal Cancel As Boolean)
+    Private Sub TXTNAFI_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTNAFI.LostFocus
 
         If TXTNAFI.Text <> "" Then
             TXTNAFI.Text = StrConv(TXTNAFI.Text, vbUpperCase)
@@ -131,9 +131,9 @@ Partial Friend Class FormSONDAGEM
         If TXTDENU.Text <> "" Then FLAGSALVAR = True
     End Sub
 
-    Private Sub TXTDENU_Exit(ByVal Cancel As Boolean)
+    Private Sub TXTDENU_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTDENU.LostFocus
         If TXTDENU.Text <> "" Then
-            TXTDENU.Text = Format(TXTDENU.Text, "00")
+            TXTDENU.Text = Format(Val(TXTDENU.Text), "00")
         End If
     End Sub
 
@@ -153,7 +153,7 @@ Partial Friend Class FormSONDAGEM
         If TXTELC3.Text <> "" Then FLAGSALVAR = True
     End Sub
 
-    Private Sub TXTREFE_Exit(ByVal Cancel As Boolean)
+    Private Sub TXTREFE_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTREFE.LostFocus
         ' This runs even on an empty box: 7 becomes "0007", and empty or non-numeric text becomes
         ' "0000".
         TXTREFE.Text = Format(Val(TXTREFE.Text), "0000")
@@ -384,7 +384,7 @@ Partial Friend Class FormSONDAGEM
         ' being read at -1 and leaves TXTHT1 unchanged.
         ILM1 = ComboBox1.SelectedIndex : If ILM1 > -1 Then TXTHT1 = LMN(ILM1)
     End Sub
-    Private Sub COMBOBOX1_Exit(ByVal Cancel As Boolean)
+    Private Sub COMBOBOX1_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.LostFocus
 
         If ComboBox2.Text = "" Then ComboBox2.SelectedIndex = 0
     End Sub
@@ -393,7 +393,7 @@ Partial Friend Class FormSONDAGEM
         ILM2 = ComboBox2.SelectedIndex : If ILM2 > -1 Then TXTHT2 = LMN(ILM2)
     End Sub
 
-    Private Sub COMBOBOX2_Exit(ByVal Cancel As Boolean)
+    Private Sub COMBOBOX2_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.LostFocus
 
         If ComboBox3.Text = "" Then ComboBox3.SelectedIndex = 0
     End Sub
@@ -402,7 +402,7 @@ Partial Friend Class FormSONDAGEM
         ILM3 = ComboBox3.SelectedIndex : If ILM3 > -1 Then TXTHT3 = LMN(ILM3)
     End Sub
 
-    Private Sub COMBOBOX3_Exit(ByVal Cancel As Boolean)
+    Private Sub COMBOBOX3_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox3.LostFocus
 
         If ComboBox4.Text = "" Then ComboBox4.SelectedIndex = 0
     End Sub

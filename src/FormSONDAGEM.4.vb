@@ -190,7 +190,7 @@ Partial Friend Class FormSONDAGEM
 			TXTPROFS.Text = TXT
 		End If
 	End Sub
-	Private Sub TXTGO1S_Exit(ByVal Cancel As Boolean)
+	Private Sub TXTGO1S_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTGO1S.LostFocus
 		If TXTGO1S.Text = "" Then
 			TXTGO1S.Text = "  "
 		End If
@@ -200,7 +200,7 @@ Partial Friend Class FormSONDAGEM
 			TXTCA1S.Text = "15"
 		End If
 	End Sub
-	Private Sub TXTGO2S_Exit(ByVal Cancel As Boolean)
+	Private Sub TXTGO2S_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTGO2S.LostFocus
 		If TXTGO2S.Text = "" Then
 			TXTGO2S.Text = "  "
 		End If
@@ -209,7 +209,7 @@ Partial Friend Class FormSONDAGEM
 			TXTCA2S.Text = "15"
 		End If
 	End Sub
-	Private Sub TXTGO3S_Exit(ByVal Cancel As Boolean)
+	Private Sub TXTGO3S_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTGO3S.LostFocus
 		If TXTGO3S.Text = "" Then
 			TXTGO3S.Text = "  "
 		End If
@@ -218,19 +218,19 @@ Partial Friend Class FormSONDAGEM
 			TXTCA3S.Text = "15"
 		End If
 	End Sub
-	Private Sub TXTCA1S_Exit(ByVal Cancel As Boolean)
+	Private Sub TXTCA1S_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTCA1S.LostFocus
 		If TXTCA1S.Text = "" Then
 			TXTCA1S.Text = "  "
 		End If
 		TXTCA1S.Text = LSet(TXTCA1S.Text, 2)
 	End Sub
-	Private Sub TXTCA2S_Exit(ByVal Cancel As Boolean)
+	Private Sub TXTCA2S_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTCA2S.LostFocus
 		If TXTCA2S.Text = "" Then
 			TXTCA2S.Text = "  "
 		End If
 		TXTCA2S.Text = LSet(TXTCA2S.Text, 2)
 	End Sub
-	Private Sub TXTCA3S_Exit(ByVal Cancel As Boolean)
+	Private Sub TXTCA3S_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTCA3S.LostFocus
 		If TXTCA3S.Text = "" Then
 			TXTCA3S.Text = "  "
 		End If

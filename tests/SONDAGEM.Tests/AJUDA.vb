@@ -14,8 +14,13 @@ Friend Module AJUDA
 
     ''' <summary>
     ''' Grava ARQDAT (empresa e "9" mais o ultimo arquivo) e um arquivo de referencias vazio numa
-    ''' pasta nova, e aponta USERS2 e USERS4 para eles.
+    ''' pasta nova, aponta USERS2 e USERS4 para eles e abre o dialogo.
     ''' </summary>
+    Function ABRIR(ByVal NOME As String, Optional ByVal ARQTXT As String = "") As FormSONDAGEM
+        PREPARAR(NOME, ARQTXT)
+        Return REABRIR()
+    End Function
+
     Sub PREPARAR(ByVal NOME As String, Optional ByVal ARQTXT As String = "")
         PASTA = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(PASTA)
@@ -29,12 +34,26 @@ Friend Module AJUDA
         RESPOSTAS.Clear()
     End Sub
 
-    Function ABRIR(ByVal NOME As String, Optional ByVal ARQTXT As String = "") As FormSONDAGEM
-        PREPARAR(NOME, ARQTXT)
-        ABRIR = New FormSONDAGEM
-        ABRIR.Show()
+    ''' <summary>
+    ''' Abre o dialogo de novo sobre os arquivos que ja estao la.
+    ''' </summary>
+    Function REABRIR() As FormSONDAGEM
+        REABRIR = New FormSONDAGEM
+        REABRIR.Show()
         Application.DoEvents()
     End Function
+
+    ''' <summary>
+    ''' Entra em cada caixa, digita o seu texto (Nothing: nenhum) e sai dela, como quem passa de
+    ''' uma a outra com Tab; a ultima sai para o botao SAIR.
+    ''' </summary>
+    Sub DIGITAR(ByVal F As FormSONDAGEM, ByVal ParamArray PARES() As Object)
+        For K = 0 To PARES.Length - 1 Step 2
+            PARES(K).Focus()
+            If PARES(K + 1) IsNot Nothing Then PARES(K).Text = PARES(K + 1)
+        Next
+        F.CMDSAIR.Focus()
+    End Sub
 
     ''' <summary>
     ''' Cada resposta e o texto do botao a clicar na janela de cima, ou o caminho a dar a um
