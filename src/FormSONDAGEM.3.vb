@@ -206,7 +206,7 @@ Partial Friend Class FormSONDAGEM
             ' Depths are stored as text but compared with Val, so ordering is numeric. The new row
             ' goes before the first row whose depth is not smaller.
             Do While Val(TXTPROF1S.Text) > Val(MATERIAL(I, 1)) And I <= NM
-                For J = 1 To 9
+                For J = 1 To 16
                     MATERIALV(K, J) = MATERIAL(I, J)
                 Next J
                 I = I + 1
