@@ -23,33 +23,33 @@ Partial Friend Class FormSONDAGEM
     ''' </summary>
     Public Sub VERIFICADADOS()
         XFLAGVERIFICA = False '--------------------------- REFER
-        If IsNothing(Me.TXTCLIE.Text) _
+        If Me.TXTCLIE.Text = "" _
         Then Me.TXTCLIE.Focus() : Call MsgBox("*** Informe o Nome do Cliente. ***") : Exit Sub '--------------------------- CLIE
-        If IsNothing(Me.TXTREFE.Text) _
+        If Me.TXTREFE.Text = "" _
         Then Me.TXTREFE.Focus() : Call MsgBox("*** Informe o Numero do Relatorio. ***") : Exit Sub '--------------------------- ENDR
-        If IsNothing(Me.TXTENDR.Text) _
+        If Me.TXTENDR.Text = "" _
         Then Me.TXTENDR.Focus() : Call MsgBox("*** Informe o Endereço. ***") : Exit Sub '--------------------------- BCES
-        If IsNothing(Me.TXTBCES.Text) _
+        If Me.TXTBCES.Text = "" _
         Then Me.TXTBCES.Focus() : Call MsgBox("*** Informe o Bairro / Cidade / Estado. ***") : Exit Sub '--------------------------- NFUR
-        If IsNothing(Me.TXTNFUR.Text) _
+        If Me.TXTNFUR.Text = "" _
         Then Me.TXTNFUR.Focus() : Call MsgBox("*** Informe o Numero do furo. ***") : Exit Sub '--------------------------- DIMA
-        If IsNothing(Me.TXTDIMA.Text) _
+        If Me.TXTDIMA.Text = "" _
         Then Me.TXTDIMA.Focus() : Call MsgBox("*** Informe a Data de Inicio. ***") : Exit Sub '--------------------------- COT1
-        If IsNothing(Me.TXTCOT1.Text) _
+        If Me.TXTCOT1.Text = "" _
         Then Me.TXTCOT1.Focus() : Call MsgBox("*** Informe a Cota do Furo. ***") : Exit Sub '--------------------------- ENGE
-        If IsNothing(Me.TXTENGE.Text) _
+        If Me.TXTENGE.Text = "" _
         Then Me.TXTENGE.Focus() : Call MsgBox("*** Informe o revestimento. ***") : Exit Sub '--------------------------- DENU
-        If IsNothing(Me.TXTDENU.Text) _
+        If Me.TXTDENU.Text = "" _
         Then Me.TXTDENU.Focus() : Call MsgBox("*** Informe o Numero do Desenho. ***") : Exit Sub '--------------------------- DEST
-        If IsNothing(Me.TXTDEST.Text) _
+        If Me.TXTDEST.Text = "" _
         Then Me.TXTDEST.Focus() : Call MsgBox("*** Informe o Nome do Desenhista. ***") : Exit Sub '--------------------------- NAIN
-        If IsNothing(Me.TXTNAIN.Text) _
+        If Me.TXTNAIN.Text = "" _
         Then Me.TXTNAIN.Focus() : Call MsgBox("*** Informe o Nivel Inicial. ***") : Exit Sub '--------------------------- NAINDH
-        If IsNothing(Me.TXTNAINDH.Text) _
+        If Me.TXTNAINDH.Text = "" _
         Then Me.TXTNAINDH.Focus() : Call MsgBox("*** Informe a Data e Hora do Nivel Inicial. ***") : Exit Sub '--------------------------- NAFI
-        If IsNothing(Me.TXTNAFI.Text) _
+        If Me.TXTNAFI.Text = "" _
         Then Me.TXTNAFI.Focus() : Call MsgBox("*** Informe o Nivel Final. ***") : Exit Sub '--------------------------- NAFIDH
-        If IsNothing(Me.TXTNAFIDH.Text) _
+        If Me.TXTNAFIDH.Text = "" _
         Then Me.TXTNAFIDH.Focus() : Call MsgBox("*** Informe a Data e Hora do Nivel Final. ***") : Exit Sub '---------------------------
         XFLAGVERIFICA = True
     End Sub
