@@ -1,8 +1,6 @@
 Public Class GOLPESTESTES
     Private Sub ADICIONAR(ByVal F As FormSONDAGEM, ByVal PROF As String, ByVal GOLPES1 As String)
-        F.TXTPROFS.Text = PROF
-        F.TXTGO1S.Text = GOLPES1
-        F.TXTCA1S.Text = "15"
+        DIGITAR(F, F.TXTPROFS, PROF, F.TXTGO1S, GOLPES1, F.TXTCA1S, "15")
         F.CMDOK.PerformClick()
     End Sub
 
