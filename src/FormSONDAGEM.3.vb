@@ -49,10 +49,10 @@ Partial Friend Class FormSONDAGEM
         If TXTCOT1.Text <> "" Then
             ' Val reads only a dot as the decimal point, so a typed "3,5" becomes 3.00. Format
             ' uses the culture's separator, and the loop turns a comma back into a dot so a later
-            ' Val reads the stored text correctly. Only the first five characters are kept.
+            ' Val reads the stored text correctly.
             TXTCOT1.Text = Format(Val(TXTCOT1.Text), "0.00")
             TXT = ""
-            For I = 1 To 5
+            For I = 1 To Len(TXTCOT1.Text)
                 If Mid(TXTCOT1.Text, I, 1) = "," Then TXT = TXT & "." Else TXT = TXT & Mid(TXTCOT1.Text, I, 1)
             Next I
             TXTCOT1.Text = TXT
@@ -68,7 +68,7 @@ Partial Friend Class FormSONDAGEM
         If TXTENGE.Text <> "" Then
             TXTENGE.Text = Format(Val(TXTENGE.Text), "0.00")
             TXT = ""
-            For I = 1 To 5
+            For I = 1 To Len(TXTENGE.Text)
                 If Mid(TXTENGE.Text, I, 1) = "," Then TXT = TXT & "." Else TXT = TXT & Mid(TXTENGE.Text, I, 1)
             Next I
             TXTENGE.Text = TXT
@@ -92,7 +92,7 @@ Partial Friend Class FormSONDAGEM
             If TXTNAIN.Text <> "SECO" And TXTNAIN.Text <> "NFE" Then
                 TXTNAIN.Text = Format(Val(TXTNAIN.Text), "0.00")
                 TXT = ""
-                For I = 1 To 5
+                For I = 1 To Len(TXTNAIN.Text)
                     If Mid(TXTNAIN.Text, I, 1) = "," Then TXT = TXT & "." Else TXT = TXT & Mid(TXTNAIN.Text, I, 1)
                 Next I
                 TXTNAIN.Text = TXT
@@ -115,7 +115,7 @@ Partial Friend Class FormSONDAGEM
             If TXTNAFI.Text <> "SECO" And TXTNAFI.Text <> "NFE" Then
                 TXTNAFI.Text = Format(Val(TXTNAFI.Text), "0.00")
                 TXT = ""
-                For I = 1 To 5
+                For I = 1 To Len(TXTNAFI.Text)
                     If Mid(TXTNAFI.Text, I, 1) = "," Then TXT = TXT & "." Else TXT = TXT & Mid(TXTNAFI.Text, I, 1)
                 Next I
                 TXTNAFI.Text = TXT
@@ -304,6 +304,7 @@ Partial Friend Class FormSONDAGEM
         TXTTEXTO1.Text = ""
         TXTTEXTO2.Text = ""
         TXTTEXTO3.Text = ""
+        TXTTEXTO.Text = ""
         FLAGSALVAR = True
     End Sub
 

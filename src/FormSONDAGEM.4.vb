@@ -74,12 +74,12 @@ Partial Friend Class FormSONDAGEM
 			' position.
 			ILB = K - 1
 			GOLPESV(K, 1) = TXTPROFS.Text
-			GOLPESV(K, 2) = TXTGO1S.Text
-			GOLPESV(K, 3) = TXTCA1S.Text
-			GOLPESV(K, 4) = TXTGO2S.Text
-			GOLPESV(K, 5) = TXTCA2S.Text
-			GOLPESV(K, 6) = TXTGO3S.Text
-			GOLPESV(K, 7) = TXTCA3S.Text
+			GOLPESV(K, 2) = RSet(TXTGO1S.Text, 2)
+			GOLPESV(K, 3) = RSet(TXTCA1S.Text, 2)
+			GOLPESV(K, 4) = RSet(TXTGO2S.Text, 2)
+			GOLPESV(K, 5) = RSet(TXTCA2S.Text, 2)
+			GOLPESV(K, 6) = RSet(TXTGO3S.Text, 2)
+			GOLPESV(K, 7) = RSet(TXTCA3S.Text, 2)
 			K = K + 1
 			Do While I <= NG
 				For J = 1 To 7

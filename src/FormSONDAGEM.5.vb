@@ -14,16 +14,16 @@ Partial Class FormSONDAGEM
         OpenFileDialog1.FileName = XARQTXT
         OpenFileDialog1.DefaultExt = "txt"
         OpenFileDialog1.Filter = "Arquivo de Sondagem (*.txt) |*.txt"
-        OpenFileDialog1.ShowDialog()
-        XARQTXT = OpenFileDialog1.FileName
-        If XARQTXT <> "" Then
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
+            XARQTXT = OpenFileDialog1.FileName
 
             FRMSONDAGEM.Text = XARQTXT
             Me.Text = XNOME & " * BOLETIM DE SONDAGEM"
 
             ' File number 1 is also used by LERARQDAT, so the two reads must not overlap. A file
-            ' that ends before all lines below are read raises an error.
+            ' that ends before all lines below are read raises an error, and Finally still closes it.
             FileOpen(1, XARQTXT, OpenMode.Input)
+            Try
 
             LINHA(1) = LineInput(1)
             LINHA(2) = LineInput(1)
@@ -142,9 +142,11 @@ Partial Class FormSONDAGEM
             Next I
             SUBLBMATERIAL()
 
+            Finally
             Dim xarqnum(0) As Integer
             xarqnum(0) = 1
             FileClose(xarqnum)
+            End Try
             CMDFR1_Click(CMDFR1, New System.EventArgs())
 
             ' Freshly loaded data counts as saved.
@@ -172,8 +174,7 @@ Partial Class FormSONDAGEM
             SaveFileDialog1.Filter = "Arquivo de Sondagem (*.txt) |*.txt"
             If XARQTXT = "" Then XARQTXT = TXTREFE.Text & "-" & TXTNFUR.Text
             SaveFileDialog1.FileName = XARQTXT
-            SaveFileDialog1.ShowDialog()
-            XARQTXT = SaveFileDialog1.FileName
+            If SaveFileDialog1.ShowDialog() = DialogResult.OK Then XARQTXT = SaveFileDialog1.FileName Else XARQTXT = ""
         End If
 
         If XARQTXT <> "" Then
@@ -264,9 +265,9 @@ Partial Class FormSONDAGEM
                 XVSOMAZ = GOLPES(I, 3) & "   "
                 XVSOMAW = RSet(GOLPES(I, 4), 2) & "/"
                 XVSOMAK = GOLPES(I, 5) & "   "
-                ' A pair is written only when both halves are present. If the middle pair is empty
-                ' and the last is not, the last pair lands in columns 17-21 and is read back into
-                ' the middle slot.
+                ' A pair is written only when both halves are present. CMDOK_Click keeps an empty
+                ' half as two spaces, so only a row read from a line that ends before column 17
+                ' has an empty middle pair, and then its last pair is empty too.
                 If GOLPES(I, 4) <> "" And GOLPES(I, 5) <> "" Then
                     XVSOMAW = RSet(GOLPES(I, 4), 2) & "/"
                     XVSOMAK = GOLPES(I, 5) & "   "
@@ -316,8 +317,8 @@ Partial Class FormSONDAGEM
 
     End Sub
     ''' <summary>
-    ''' Declining the save prompt here cancels the drawing and keeps the dialog open, unlike
-    ''' CMDSAIR_Click, which closes either way.
+    ''' Declining the save prompt, or cancelling its file dialog, cancels the drawing and keeps
+    ''' the dialog open, unlike CMDSAIR_Click, which closes either way.
     ''' </summary>
     Private Sub CMDDESENHAR_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMDDESENHAR.Click
         CMDFR1_Click(CMDFR1, New System.EventArgs())
@@ -329,6 +330,7 @@ Partial Class FormSONDAGEM
                 X = MsgBox("Deseja SALVAR ?", 36, "Aviso")
                 If X = 6 Then ' Clicou SIM
                     CMDSALVARDADOS_Click(CMDSALVARDADOS, New System.EventArgs())
+                    If FLAGSALVAR Then Exit Sub
                 Else
                     Exit Sub
                 End If

@@ -72,6 +72,14 @@ Public Class DADOSTESTES
             Assert.Equal(ANTES, CAMPOS(F))
             Assert.Equal(GOLPES, F.LBGOLPES.Items.Cast(Of String))
             Assert.Equal(CAMADAS, F.LBMATERIAL.Items.Cast(Of String))
+
+            ' Cancelar a escolha do arquivo nao recarrega o arquivo ja conhecido.
+            F.TXTCLIE.Text = "OUTRO"
+            MENSAGENS.Clear()
+            RESPONDER("No")
+            F.CMDABRIRDADOS.PerformClick()
+            Assert.Equal({"Deseja SALVAR ?", "Nenhum arquivo foi escolhido ou o procedimento foi cancelado pelo usuário."}, MENSAGENS)
+            Assert.Equal("OUTRO", F.TXTCLIE.Text)
         End Using
     End Sub
 
@@ -79,6 +87,11 @@ Public Class DADOSTESTES
     Public Sub J4_J7_O_FURO_SP01_GRAVA_A_REFERENCIA_QUE_OUTRO_FURO_ENCONTRA()
         Using F = ABRIR("GEOTEC")
             DIGITAR(F, F.TXTREFE, "12", F.TXTNFUR, "SP-01", F.TXTCLIE, "PREFEITURA", F.TXTENDR, "RUA A", F.TXTBCES, "CENTRO")
+            ' Cancelar o primeiro SALVAR nao grava nada.
+            RESPONDER()
+            F.CMDSALVARDADOS.PerformClick()
+            Assert.Equal({"Nenhum arquivo foi escolhido ou o procedimento foi cancelado pelo usuário."}, MENSAGENS)
+            Assert.Empty(File.ReadAllLines(ARQREF))
             RESPONDER(Path.Combine(PASTA, "A.TXT"), "OK")
             F.CMDSALVARDADOS.PerformClick()
         End Using

@@ -15,8 +15,8 @@ Public Class DESENHARTESTES
 
     <Fact>
     Public Sub J9_DESENHAR_PEDE_SALVAR_E_GRAVA_TIPO_1()
-        Dim ARQ = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim F = ABRIR("GEOTEC", ARQ)
+        Dim F = ABRIR("GEOTEC")
+        Dim ARQ = Path.Combine(PASTA, "A.TXT")
         For Each C In {F.TXTCLIE, F.TXTREFE, F.TXTENDR, F.TXTBCES, F.TXTNFUR, F.TXTDIMA, F.TXTCOT1,
                        F.TXTENGE, F.TXTDENU, F.TXTDEST, F.TXTNAIN, F.TXTNAINDH, F.TXTNAFI, F.TXTNAFIDH}
             C.Text = "1"
@@ -25,11 +25,18 @@ Public Class DESENHARTESTES
         RESPONDER("No")
         F.CMDDESENHAR.PerformClick()
         Assert.False(F.IsDisposed)
-        Assert.Equal({"GEOTEC", "9" & ARQ}, File.ReadAllLines(ARQDAT))
+        Assert.Equal({"GEOTEC", "9"}, File.ReadAllLines(ARQDAT))
 
-        RESPONDER("Yes", "OK")
+        ' Cancelar o arquivo depois do Sim tambem fica no dialogo.
+        RESPONDER("Yes")
         F.CMDDESENHAR.PerformClick()
-        Assert.Equal({"Deseja SALVAR ?", "Deseja SALVAR ?", "ARQUIVO " & ARQ & " SALVO COM SUCESSO!"}, MENSAGENS)
+        Assert.False(F.IsDisposed)
+        Assert.Equal({"GEOTEC", "9"}, File.ReadAllLines(ARQDAT))
+
+        MENSAGENS.Clear()
+        RESPONDER("Yes", ARQ, "OK")
+        F.CMDDESENHAR.PerformClick()
+        Assert.Equal({"Deseja SALVAR ?", "ARQUIVO " & ARQ & " SALVO COM SUCESSO!"}, MENSAGENS)
         Assert.True(F.IsDisposed)
         Assert.Equal({"GEOTEC", "1" & ARQ}, File.ReadAllLines(ARQDAT))
         Assert.Equal("MODELO-2", Bricscad.ApplicationServices.Application.GetSystemVariable("USERS5"))
