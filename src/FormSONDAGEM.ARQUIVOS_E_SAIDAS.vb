@@ -3,10 +3,7 @@ Partial Class FormSONDAGEM
 
     Private Sub CMDABRIRDADOS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMDABRIRDADOS.Click
         If FLAGSALVAR Then
-            Dim X As Integer
-            ' 36 asks Yes/No with a question icon, and 6 is the Yes result.
-            X = MsgBox("Deseja SALVAR ?", 36, "Aviso")
-            If X = 6 Then CMDSALVARDADOS_Click(CMDSALVARDADOS, New System.EventArgs())
+            If MsgBox("Deseja SALVAR ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Aviso") = MsgBoxResult.Yes Then CMDSALVARDADOS_Click(CMDSALVARDADOS, New System.EventArgs())
         End If
         OpenFileDialog1.CheckFileExists = True
         OpenFileDialog1.ReadOnlyChecked = True
@@ -143,9 +140,7 @@ Partial Class FormSONDAGEM
             SUBLBMATERIAL()
 
             Finally
-            Dim xarqnum(0) As Integer
-            xarqnum(0) = 1
-            FileClose(xarqnum)
+            FileClose(1)
             End Try
             CMDFR1_Click(CMDFR1, New System.EventArgs())
 
@@ -153,7 +148,7 @@ Partial Class FormSONDAGEM
             FLAGSALVAR = False
 
         Else
-            MsgBox("Nenhum arquivo foi escolhido ou o procedimento foi cancelado pelo usuário.", 64, "Arquivo não definido")
+            MsgBox("Nenhum arquivo foi escolhido ou o procedimento foi cancelado pelo usuário.", MsgBoxStyle.Information, "Arquivo não definido")
         End If
 
     End Sub
@@ -303,16 +298,14 @@ Partial Class FormSONDAGEM
             Next I
 
 
-            Dim xarqnum(0) As Integer
-            xarqnum(0) = 2
-            FileClose(xarqnum)
+            FileClose(2)
 
             MsgBox("ARQUIVO " & XARQTXT & " SALVO COM SUCESSO!")
             ' Exact, case-sensitive match on the hole number.
             If TXTNFUR.Text = "SP-01" Then SUBGRAVAREF()
             FLAGSALVAR = False
         Else
-            MsgBox("Nenhum arquivo foi escolhido ou o procedimento foi cancelado pelo usuário.", 64, "Arquivo não definido")
+            MsgBox("Nenhum arquivo foi escolhido ou o procedimento foi cancelado pelo usuário.", MsgBoxStyle.Information, "Arquivo não definido")
         End If
 
     End Sub
@@ -326,9 +319,7 @@ Partial Class FormSONDAGEM
         VERIFICADADOS()
         If XFLAGVERIFICA Then
             If FLAGSALVAR Then
-                Dim X As Integer
-                X = MsgBox("Deseja SALVAR ?", 36, "Aviso")
-                If X = 6 Then ' Clicou SIM
+                If MsgBox("Deseja SALVAR ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Aviso") = MsgBoxResult.Yes Then ' Clicou SIM
                     CMDSALVARDADOS_Click(CMDSALVARDADOS, New System.EventArgs())
                     If FLAGSALVAR Then Exit Sub
                 Else
@@ -350,9 +341,7 @@ Partial Class FormSONDAGEM
 
     Private Sub CMDSAIR_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CMDSAIR.Click
         If FLAGSALVAR Then
-            Dim X As Integer
-            X = MsgBox("Deseja SALVAR ?", 36, "Aviso")
-            If X = 6 Then CMDSALVARDADOS_Click(CMDSALVARDADOS, New System.EventArgs())
+            If MsgBox("Deseja SALVAR ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Aviso") = MsgBoxResult.Yes Then CMDSALVARDADOS_Click(CMDSALVARDADOS, New System.EventArgs())
         End If
         XTIPO = 9
         GRAVARARQDAT()
@@ -371,9 +360,7 @@ Partial Class FormSONDAGEM
         XTIPO = Val(Mid(XX, 1, 1))
         XARQTXT = Mid(XX, 2)
 
-        Dim xarqnum(0) As Integer
-        xarqnum(0) = 1
-        FileClose(xarqnum)
+        FileClose(1)
 
     End Sub
 
