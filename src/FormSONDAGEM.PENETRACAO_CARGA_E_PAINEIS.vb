@@ -101,7 +101,7 @@ Partial Friend Class FormSONDAGEM
 		End If
 		LBGOLPES.Items.Clear()
 		For I = 1 To NG
-			LBGOLPES.Items.Add((GOLPES(I, 1) + ("    " + (GOLPES(I, 2) + ("    " + (GOLPES(I, 3) + ("       " + (GOLPES(I, 4) + ("    " + (GOLPES(I, 5) + ("        " + (GOLPES(I, 6) + ("    " + GOLPES(I, 7))))))))))))))
+			LBGOLPES.Items.Add(GOLPES(I, 1) & "    " & GOLPES(I, 2) & "    " & GOLPES(I, 3) & "       " & GOLPES(I, 4) & "    " & GOLPES(I, 5) & "        " & GOLPES(I, 6) & "    " & GOLPES(I, 7))
 		Next I
 		' Setting SelectedIndex to a row raises SelectedIndexChanged, which loads that row into
 		' the text boxes. The boxes are cleared after this line so the form ends empty. Clearing
@@ -146,7 +146,7 @@ Partial Friend Class FormSONDAGEM
 		End If
 		LBGOLPES.Items.Clear()
 		For I = 1 To NG
-			LBGOLPES.Items.Add((GOLPES(I, 1) + ("    " + (GOLPES(I, 2) + ("    " + (GOLPES(I, 3) + ("       " + (GOLPES(I, 4) + ("    " + (GOLPES(I, 5) + ("        " + (GOLPES(I, 6) + ("    " + GOLPES(I, 7))))))))))))))
+			LBGOLPES.Items.Add(GOLPES(I, 1) & "    " & GOLPES(I, 2) & "    " & GOLPES(I, 3) & "       " & GOLPES(I, 4) & "    " & GOLPES(I, 5) & "        " & GOLPES(I, 6) & "    " & GOLPES(I, 7))
 		Next I
 		LBGOLPES.SelectedIndex = ILB
 		TXTPROFS.Focus()
