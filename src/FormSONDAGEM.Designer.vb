@@ -1,17 +1,3 @@
-Imports Bricscad.ApplicationServices
-Imports Teigha.DatabaseServices
-Imports Teigha.Geometry
-Imports Teigha.Runtime
-Imports Bricscad.EditorInput
-Imports Teigha.GraphicsInterface
-Imports Bricscad.Windows
-Imports System.Windows.Forms
-Imports System.Drawing
-Imports System.ComponentModel
-Imports Microsoft.VisualBasic
-Imports System
-Imports System.Diagnostics
-
 Partial Friend Class FormSONDAGEM
     Inherits System.Windows.Forms.Form
 

@@ -1,16 +1,3 @@
-Imports BricsCad.ApplicationServices
-Imports BricsCad.Runtime
-Imports BricsCad.EditorInput
-Imports Teigha.DatabaseServices
-Imports Teigha.Geometry
-Imports Teigha.Colors
-Imports Teigha.GraphicsInterface
-Imports System.Math
-Imports System.Runtime.InteropServices
-Imports System.Data.SqlClient
-Imports System.Data.OleDb
-Imports System.Data.Odbc
-Imports System.Runtime.InteropServices.Marshal
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class FormSONDAGEM
     Inherits System.Windows.Forms.Form
