@@ -321,17 +321,6 @@ Partial Friend Class FormSONDAGEM
         End If
     End Sub
 
-    Private Sub TXTPROF1S_Exit(ByVal Cancel As Boolean)
-        If TXTPROF1S.Text <> "" Then
-            TXTPROF1S.Text = Format(Val(TXTPROF1S.Text), "00.00")
-            TXT = ""
-            For I = 1 To 5
-                If Mid(TXTPROF1S.Text, I, 1) = "," Then TXT = TXT & "." Else TXT = TXT & Mid(TXTPROF1S.Text, I, 1)
-            Next I
-            TXTPROF1S.Text = TXT
-        End If
-    End Sub
-
     Private Sub TXTPROF2S_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTPROF2S.LostFocus
         If TXTPROF2S.Text <> "" Then
             TXTPROF2S.Text = Format(Val(TXTPROF2S.Text), "00.00")
@@ -345,26 +334,6 @@ Partial Friend Class FormSONDAGEM
             If ComboBox1.Text = "" Then ComboBox1.SelectedIndex = 0
             ' An end depth equal to the start depth marks the bottom of the hole. The label is
             ' added only when the description is still empty.
-            If TXTPROF2S.Text = TXTPROF1S.Text Then
-                If FLAGGEO Then
-                    If TXTTEXTO1.Text = "" Then TXTTEXTO1.Text = "LIMITE DA SONDAGEM"
-                Else
-                    If TXTTEXTO.Text = "" Then TXTTEXTO.Text = "LIMITE DA SONDAGEM"
-                End If
-            End If
-        End If
-    End Sub
-
-    Private Sub TXTPROF2S_Exit(ByVal Cancel As Boolean)
-
-        If TXTPROF2S.Text <> "" Then
-            TXTPROF2S.Text = Format(Val(TXTPROF2S.Text), "00.00")
-            TXT = ""
-            For I = 1 To 5
-                If Mid(TXTPROF2S.Text, I, 1) = "," Then TXT = TXT & "." Else TXT = TXT & Mid(TXTPROF2S.Text, I, 1)
-            Next I
-            TXTPROF2S.Text = TXT
-            If ComboBox1.Text = "" Then ComboBox1.SelectedIndex = 0
             If TXTPROF2S.Text = TXTPROF1S.Text Then
                 If FLAGGEO Then
                     If TXTTEXTO1.Text = "" Then TXTTEXTO1.Text = "LIMITE DA SONDAGEM"

@@ -176,20 +176,6 @@ Partial Friend Class FormSONDAGEM
 			TXTPROFS.Text = TXT
 		End If
 	End Sub
-	Private Sub TXTPROFS_Exit(ByVal Cancel As Boolean)
-		If Not TXTPROFS.Text = "" Then
-			TXTPROFS.Text = Format(Val(TXTPROFS.Text), "00.00")
-			TXT = ""
-			For I = 1 To 5
-				If Mid(TXTPROFS.Text, I, 1) = "," Then
-					TXT = TXT + "."
-				Else
-					TXT = TXT + Mid(TXTPROFS.Text, I, 1)
-				End If
-			Next I
-			TXTPROFS.Text = TXT
-		End If
-	End Sub
 	Private Sub TXTGO1S_Exit(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTGO1S.LostFocus
 		If TXTGO1S.Text = "" Then
 			TXTGO1S.Text = "  "
