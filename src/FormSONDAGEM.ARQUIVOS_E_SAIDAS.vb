@@ -177,7 +177,6 @@ Partial Class FormSONDAGEM
             FRMSONDAGEM.Text = XARQTXT
             Me.Text = XNOME & " * BOLETIM DE SONDAGEM"
 
-            ' OpenMode.Output replaces any existing content.
             FileOpen(2, XARQTXT, OpenMode.Output)
             LI(1) = "RELATÓRIO............ = "
             LI(2) = "CLIENTE ............. = "

@@ -9,8 +9,7 @@ Partial Friend Class FormSONDAGEM
     '---------------------------------------------------------------------------
     '---------------
     Sub GRAVARARQDAT()
-        ' Opens with Output, so the file is replaced on each call, not appended. XTIPO and XARQTXT
-        ' go on one line with no separator between them.
+        ' XTIPO and XARQTXT go on one line with no separator between them.
         FileOpen(1, XARQDAT, OpenMode.Output)
         PrintLine(1, XNOME)
         PrintLine(1, XTIPO & XARQTXT)

@@ -5,10 +5,6 @@ Partial Friend Class FormSONDAGEM
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
     Public ToolTip1 As System.Windows.Forms.ToolTip
-    ''' <summary>
-    ''' WithEvents lets methods attach through Handles clauses; assigning another control to the
-    ''' field moves those handlers to it.
-    ''' </summary>
     Public WithEvents TXTCLIE As TextBox
     Public WithEvents TXTREFE As TextBox
     Public WithEvents TXTENDR As TextBox
@@ -87,55 +83,28 @@ Partial Friend Class FormSONDAGEM
     Friend WithEvents OpenFileDialog1 As OpenFileDialog
     Friend WithEvents SaveFileDialog1 As SaveFileDialog
 
-    ''' <summary>
-    ''' A VB.NET type clause applies to every name before it in the list, so I, J, K and NG are
-    ''' Short as well, limited to -32768..32767.
-    ''' </summary>
     Dim I, J, K, NG As Short, NM As Short
     Dim ILB, ILBM, ILM1, ILM2, ILM3, ILM4 As Short
     Dim TB As String
     Dim PI As Double
     Dim TXT As String
-    ''' <summary>
-    ''' 0 To 20 gives 21 entries, indexes 0 through 20.
-    ''' </summary>
     Dim LI(0 To 20) As String
     Dim LINHA(0 To 20) As String
-    ''' <summary>
-    ''' All four are String and stay Nothing until assigned.
-    ''' </summary>
     Dim XARQDAT, XARQTXT, XARQREF, XNOME As String
     Dim XTIPO As Short
-    ''' <summary>
-    ''' Both start as False until set.
-    ''' </summary>
     Dim FLAGGEO, FLAGSALVAR As Boolean
     Dim XFLAGVERIFICA, FLAGINS As Boolean
     Dim GOLPESX As String
-    ''' <summary>
-    ''' Bounds are inclusive: 0 To 99 by 0 To 7 gives 100 rows of 8 text cells, and index 100 throws
-    ''' IndexOutOfRangeException.
-    ''' </summary>
     Dim GOLPES(0 To 99, 0 To 7) As String
     Dim GOLPESV(0 To 99, 0 To 7) As String
     Dim MATERIALX As String
-    ''' <summary>
-    ''' 0 To 99 by 0 To 16 gives 100 rows of 17 text cells each.
-    ''' </summary>
     Dim MATERIAL(0 To 99, 0 To 16) As String
     Dim MATERIALV(0 To 99, 0 To 16) As String
     Dim TXTHT1, TXTHT2, TXTHT3, TXTHT4 As String
     Dim LMC(0 To 10) As String
     Dim LMN(0 To 10) As String
     Dim LMP(0 To 10) As String
-    ''' <summary>
-    ''' The As Double clause covers both arrays, so LME and LMA each hold 11 Doubles, indexes 0 to
-    ''' 10.
-    ''' </summary>
     Dim LME(0 To 10), LMA(0 To 10) As Double
-    ''' <summary>
-    ''' Two entries only, reachable at indexes 0 and 1.
-    ''' </summary>
     Dim TIPOREL() As String = {"MODELO-1", "MODELO-2"}
 
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -146,12 +115,9 @@ Partial Friend Class FormSONDAGEM
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal Disposing As Boolean)
-        ' With Disposing False, the call comes from finalization, so owned components are left
-        ' alone; components is also Nothing when the designer created none that need it.
         If Disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        ' Runs in every case so the base form still releases its handle and child controls.
         MyBase.Dispose(Disposing)
     End Sub
 End Class
