@@ -1,6 +1,6 @@
 Public Class CAMADASTESTES
     <Fact>
-    Public Sub J6_MATERIAIS_VAZIOS_RECEBEM_NENHUM_E_O_FUNDO_E_O_LIMITE()
+    Public Sub MATERIAIS_VAZIOS_RECEBEM_NENHUM_E_O_FUNDO_E_O_LIMITE()
         Using F = ABRIR("GEOTEC")
             F.CMDFR3.PerformClick()
             DIGITAR(F, F.TXTPROF1S, "4", F.TXTPROF2S, "4", F.ComboBox1, Nothing, F.ComboBox2, Nothing, F.ComboBox3, Nothing, F.ComboBox4, Nothing)
@@ -15,7 +15,7 @@ Public Class CAMADASTESTES
     End Sub
 
     <Fact>
-    Public Sub J6_CAMADA_ABAIXO_DE_OUTRAS_MANTEM_OS_MATERIAIS_DELAS()
+    Public Sub CAMADA_ABAIXO_DE_OUTRAS_MANTEM_OS_MATERIAIS_DELAS()
         Using F = ABRIR("GEOTEC")
             F.CMDFR3.PerformClick()
             DIGITAR(F, F.TXTPROF1S, "0", F.TXTPROF2S, "1.5")

@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class DADOSTESTES
     <Fact>
-    Public Sub J3_SAIR_DA_CAIXA_NORMALIZA_O_VALOR()
+    Public Sub SAIR_DA_CAIXA_NORMALIZA_O_VALOR()
         Using F = ABRIR("GEOTEC")
             DIGITAR(F, F.TXTREFE, "7", F.TXTCOT1, "3.5", F.TXTENGE, "2", F.TXTNAIN, "seco", F.TXTNAFI, "1.2", F.TXTDENU, "7")
             Assert.Equal({"0007", "3.50", "2.00", "SECO", "1.20", "07"},
@@ -28,7 +28,7 @@ Public Class DADOSTESTES
     End Function
 
     <Fact>
-    Public Sub J7_J8_SALVAR_E_ABRIR_DEVOLVEM_TODOS_OS_DADOS()
+    Public Sub SALVAR_E_ABRIR_DEVOLVEM_TODOS_OS_DADOS()
         Dim ANTES As Dictionary(Of String, String), GOLPES, CAMADAS As String()
         Dim ARQ As String
         Using F = ABRIR("GEOTEC")
@@ -84,7 +84,7 @@ Public Class DADOSTESTES
     End Sub
 
     <Fact>
-    Public Sub J4_J7_O_FURO_SP01_GRAVA_A_REFERENCIA_QUE_OUTRO_FURO_ENCONTRA()
+    Public Sub O_FURO_SP01_GRAVA_A_REFERENCIA_QUE_OUTRO_FURO_ENCONTRA()
         Using F = ABRIR("GEOTEC")
             DIGITAR(F, F.TXTREFE, "12", F.TXTNFUR, "SP-01", F.TXTCLIE, "PREFEITURA", F.TXTENDR, "RUA A", F.TXTBCES, "CENTRO")
             ' Cancelar o primeiro SALVAR nao grava nada.
@@ -104,7 +104,7 @@ Public Class DADOSTESTES
     End Sub
 
     <Fact>
-    Public Sub J7_O_FURO_SP01_ATUALIZA_A_REFERENCIA_DO_RELATORIO()
+    Public Sub O_FURO_SP01_ATUALIZA_A_REFERENCIA_DO_RELATORIO()
         Using F = ABRIR("GEOTEC")
             File.WriteAllLines(ARQREF, {"0003", "OUTRO", "RUA B", "SUL", "0012", "ANTIGO", "RUA C", "NORTE"})
             DIGITAR(F, F.TXTREFE, "12", F.TXTNFUR, "SP-01", F.TXTCLIE, "PREFEITURA", F.TXTENDR, "RUA A", F.TXTBCES, "CENTRO")

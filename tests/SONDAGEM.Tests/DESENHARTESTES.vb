@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class DESENHARTESTES
     <Fact>
-    Public Sub J9_CAMPO_OBRIGATORIO_VAZIO_PARA_COM_MENSAGEM()
+    Public Sub CAMPO_OBRIGATORIO_VAZIO_PARA_COM_MENSAGEM()
         Using F = ABRIR("GEOTEC")
             RESPONDER("OK")
             F.CMDDESENHAR.PerformClick()
@@ -14,7 +14,7 @@ Public Class DESENHARTESTES
     End Sub
 
     <Fact>
-    Public Sub J9_DESENHAR_PEDE_SALVAR_E_GRAVA_TIPO_1()
+    Public Sub DESENHAR_PEDE_SALVAR_E_GRAVA_TIPO_1()
         Dim F = ABRIR("GEOTEC")
         Dim ARQ = Path.Combine(PASTA, "A.TXT")
         For Each C In {F.TXTCLIE, F.TXTREFE, F.TXTENDR, F.TXTBCES, F.TXTNFUR, F.TXTDIMA, F.TXTCOT1,

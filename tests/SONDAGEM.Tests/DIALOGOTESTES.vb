@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class DIALOGOTESTES
     <Fact>
-    Public Sub J1_ABRE_COM_O_NOME_DA_EMPRESA_E_O_ULTIMO_ARQUIVO()
+    Public Sub ABRE_COM_O_NOME_DA_EMPRESA_E_O_ULTIMO_ARQUIVO()
         Using F = ABRIR("GEOTEC", "C:\SONDAGENS\0007-SP-01.TXT")
             Assert.Equal("GEOTEC * BOLETIM DE SONDAGEM", F.Text)
             Assert.Equal("C:\SONDAGENS\0007-SP-01.TXT", F.FRMSONDAGEM.Text)
@@ -14,7 +14,7 @@ Public Class DIALOGOTESTES
     End Sub
 
     <Fact>
-    Public Sub J1_BELSANEX_DESCREVE_EM_TRES_LINHAS()
+    Public Sub BELSANEX_DESCREVE_EM_TRES_LINHAS()
         Using F = ABRIR("BELSANEX")
             Assert.False(F.TXTTEXTO.Enabled)
             Assert.True(F.TXTTEXTO1.Enabled And F.TXTTEXTO2.Enabled And F.TXTTEXTO3.Enabled)
@@ -22,7 +22,7 @@ Public Class DIALOGOTESTES
     End Sub
 
     <Fact>
-    Public Sub J2_CADA_BOTAO_MOSTRA_SO_O_SEU_PAINEL()
+    Public Sub CADA_BOTAO_MOSTRA_SO_O_SEU_PAINEL()
         Using F = ABRIR("GEOTEC")
             F.CMDFR2.PerformClick()
             Assert.True(F.Frame2.Visible And Not F.Frame1.Visible And Not F.Frame3.Visible)
@@ -36,7 +36,7 @@ Public Class DIALOGOTESTES
     End Sub
 
     <Fact>
-    Public Sub J10_VIDEO_GRAVA_TIPO_8()
+    Public Sub VIDEO_GRAVA_TIPO_8()
         Dim F = ABRIR("GEOTEC", "/tmp/A.TXT")
         F.CMDVIDEO.PerformClick()
         Assert.True(F.IsDisposed)
@@ -44,7 +44,7 @@ Public Class DIALOGOTESTES
     End Sub
 
     <Fact>
-    Public Sub J11_O_COMANDO_ABRE_O_DIALOGO_E_SAIR_GRAVA_TIPO_9()
+    Public Sub O_COMANDO_ABRE_O_DIALOGO_E_SAIR_GRAVA_TIPO_9()
         PREPARAR("GEOTEC")
         RESPONDER("SAIR")
         Call New COMANDOS().SONDAGEM()
@@ -53,7 +53,7 @@ Public Class DIALOGOTESTES
     End Sub
 
     <Fact>
-    Public Sub J11_SAIR_COM_DADOS_NAO_SALVOS_PERGUNTA_ANTES()
+    Public Sub SAIR_COM_DADOS_NAO_SALVOS_PERGUNTA_ANTES()
         Dim F = ABRIR("GEOTEC")
         F.TXTCLIE.Text = "PREFEITURA"
         RESPONDER("No")

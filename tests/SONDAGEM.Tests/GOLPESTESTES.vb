@@ -5,7 +5,7 @@ Public Class GOLPESTESTES
     End Sub
 
     <Fact>
-    Public Sub J5_LINHAS_EM_ORDEM_DE_PROFUNDIDADE_E_APAGADAS()
+    Public Sub LINHAS_EM_ORDEM_DE_PROFUNDIDADE_E_APAGADAS()
         Using F = ABRIR("GEOTEC")
             F.CMDFR2.PerformClick()
             ADICIONAR(F, "03.00", "12")
