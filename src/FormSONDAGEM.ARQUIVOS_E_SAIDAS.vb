@@ -252,31 +252,31 @@ Partial Class FormSONDAGEM
             ' The count goes first because the reader uses it to know how many blow lines follow.
             PrintLine(2, NG)
 
-            Dim XVSOMAX As Object, XVSOMAY As Object, XVSOMAZ As Object, XVSOMAW As Object, XVSOMAK As Object, XVSOMAL As Object, XVSOMAM As Object
+            Dim XPARTE1 As Object, XPARTE2 As Object, XPARTE3 As Object, XPARTE4 As Object, XPARTE5 As Object, XPARTE6 As Object, XPARTE7 As Object
             For I = 1 To NG
-                XVSOMAX = GOLPES(I, 1) & "   "
-                XVSOMAY = RSet(GOLPES(I, 2), 2) & "/"
-                XVSOMAZ = GOLPES(I, 3) & "   "
-                XVSOMAW = RSet(GOLPES(I, 4), 2) & "/"
-                XVSOMAK = GOLPES(I, 5) & "   "
+                XPARTE1 = GOLPES(I, 1) & "   "
+                XPARTE2 = RSet(GOLPES(I, 2), 2) & "/"
+                XPARTE3 = GOLPES(I, 3) & "   "
+                XPARTE4 = RSet(GOLPES(I, 4), 2) & "/"
+                XPARTE5 = GOLPES(I, 5) & "   "
                 ' A pair is written only when both halves are present. CMDOK_Click keeps an empty
                 ' half as two spaces, so only a row read from a line that ends before column 17
                 ' has an empty middle pair, and then its last pair is empty too.
                 If GOLPES(I, 4) <> "" And GOLPES(I, 5) <> "" Then
-                    XVSOMAW = RSet(GOLPES(I, 4), 2) & "/"
-                    XVSOMAK = GOLPES(I, 5) & "   "
+                    XPARTE4 = RSet(GOLPES(I, 4), 2) & "/"
+                    XPARTE5 = GOLPES(I, 5) & "   "
                 Else
-                    XVSOMAW = ""
-                    XVSOMAK = ""
+                    XPARTE4 = ""
+                    XPARTE5 = ""
                 End If
                 If GOLPES(I, 6) <> "" And GOLPES(I, 7) <> "" Then
-                    XVSOMAL = RSet(GOLPES(I, 6), 2) & "/"
-                    XVSOMAM = GOLPES(I, 7)
+                    XPARTE6 = RSet(GOLPES(I, 6), 2) & "/"
+                    XPARTE7 = GOLPES(I, 7)
                 Else
-                    XVSOMAL = ""
-                    XVSOMAM = ""
+                    XPARTE6 = ""
+                    XPARTE7 = ""
                 End If
-                PrintLine(2, XVSOMAX & XVSOMAY & XVSOMAZ & XVSOMAW & XVSOMAK & XVSOMAL & XVSOMAM)
+                PrintLine(2, XPARTE1 & XPARTE2 & XPARTE3 & XPARTE4 & XPARTE5 & XPARTE6 & XPARTE7)
 
             Next I
 
@@ -285,15 +285,15 @@ Partial Class FormSONDAGEM
             For I = 1 To NM
                 ' With widths 5, 5, 6, 6, 6 and 6 plus these gaps, fields start at columns 1, 9,
                 ' 17, 25, 33 and 41, as read on load.
-                XVSOMAX = MATERIAL(I, 1) & "   "
-                XVSOMAY = MATERIAL(I, 2) & "   "
-                XVSOMAZ = MATERIAL(I, 3) & "  "
-                XVSOMAW = MATERIAL(I, 4) & "  "
-                XVSOMAK = MATERIAL(I, 5) & "  "
-                XVSOMAL = MATERIAL(I, 6)
-                XVSOMAM = MATERIAL(I, 7)
-                PrintLine(2, XVSOMAX & XVSOMAY & XVSOMAZ & XVSOMAW & XVSOMAK & XVSOMAL)
-                PrintLine(2, XVSOMAM)
+                XPARTE1 = MATERIAL(I, 1) & "   "
+                XPARTE2 = MATERIAL(I, 2) & "   "
+                XPARTE3 = MATERIAL(I, 3) & "  "
+                XPARTE4 = MATERIAL(I, 4) & "  "
+                XPARTE5 = MATERIAL(I, 5) & "  "
+                XPARTE6 = MATERIAL(I, 6)
+                XPARTE7 = MATERIAL(I, 7)
+                PrintLine(2, XPARTE1 & XPARTE2 & XPARTE3 & XPARTE4 & XPARTE5 & XPARTE6)
+                PrintLine(2, XPARTE7)
             Next I
 
 
@@ -354,10 +354,10 @@ Partial Class FormSONDAGEM
         FileOpen(1, XARQDAT, OpenMode.Input)
         XNOME = LineInput(1)
 
-        Dim XX As String
-        XX = LineInput(1)
-        XTIPO = Val(Mid(XX, 1, 1))
-        XARQTXT = Mid(XX, 2)
+        Dim XLINHA2 As String
+        XLINHA2 = LineInput(1)
+        XTIPO = Val(Mid(XLINHA2, 1, 1))
+        XARQTXT = Mid(XLINHA2, 2)
 
         FileClose(1)
 
